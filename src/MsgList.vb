@@ -1,0 +1,33 @@
+Public Class MsgList
+    Inherits RichTextBox
+
+    Public Sub Print(txt As String, Optional typ As MsgTyp = MsgTyp.Standard)
+
+        With Me
+            Dim Font As System.Drawing.Font = .Font
+
+
+            ' Set before AppendText so the new line takes this style; other typ values keep the
+            ' current one.
+            Select Case typ
+                Case MsgTyp.Standard
+                    .SelectionColor = Color.Black
+                    .SelectionFont = New Drawing.Font("Arial", 10, FontStyle.Regular)
+                Case MsgTyp.Alarm
+                    .SelectionColor = Color.Red
+                    .SelectionFont = New Drawing.Font("Arial", 10, FontStyle.Bold)
+                Case MsgTyp.Ende
+                    .SelectionColor = Color.Blue
+                    .SelectionFont = New Drawing.Font("Arial", 10, FontStyle.Bold)
+            End Select
+
+            .AppendText(Date.Now.ToLongTimeString() & ":  " & txt & vbCrLf)
+            .ScrollToCaret()
+        End With
+
+        ' Repaints the log while long work blocks the UI thread.
+        Application.DoEvents()
+
+    End Sub
+
+End Class
