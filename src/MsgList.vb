@@ -7,8 +7,9 @@ Public Class MsgList
             Dim Font As System.Drawing.Font = .Font
 
 
-            ' Set before AppendText so the new line takes this style; other typ values keep the
-            ' current one.
+            ' Set at the end of the text before AppendText, so the new line takes this style and a
+            ' selection of the user keeps its own; other typ values keep the current one.
+            .Select(.TextLength, 0)
             Select Case typ
                 Case MsgTyp.Standard
                     .SelectionColor = Color.Black

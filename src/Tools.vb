@@ -7,8 +7,8 @@ Public Class Tools
     ''' <summary>
     ''' URL des Update-Info-Servers
     ''' </summary>
-    Friend Shared URL_UpdateInf As String = "http://www.vendor.example/downloads/update_program/update.inf"
-    Friend Shared URL_UpdateZip As String = "http://www.vendor.example/downloads/update_program/update.zip"
+    Friend Shared URL_UpdateInf As String = "https://www.vendor.example/downloads/update_program/update.inf"
+    Friend Shared URL_UpdateZip As String = "https://www.vendor.example/downloads/update_program/update.zip"
     ''' <summary>
     ''' Pfad der Konfiguration:
     ''' C:\Users\USER\AppData\Local\PeldaVel;C:\Users\USER\AppData\LocalLow\PeldaVel;C:\Users\USER\AppData\Roaming\PeldaVel
