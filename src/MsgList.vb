@@ -4,9 +4,6 @@ Public Class MsgList
     Public Sub Print(txt As String, Optional typ As MsgTyp = MsgTyp.Standard)
 
         With Me
-            Dim Font As System.Drawing.Font = .Font
-
-
             ' Set at the end of the text before AppendText, so the new line takes this style and a
             ' selection of the user keeps its own; other typ values keep the current one.
             .Select(.TextLength, 0)
