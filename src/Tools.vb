@@ -74,13 +74,13 @@ Public Class Tools
     ''' Path and result live in shared fields, so calls must not overlap.
     ''' </summary>
     Friend Shared Function PathExistsTimeOut(ByVal pfad As String) As Boolean
-        m_File = pfad
+        m_Pfad = pfad
         m_Exists = False
         Dim tr As New Thread(New ThreadStart(
             Sub()
                 Try
                     ' Throws for a missing or unreachable folder, leaving m_Exists False.
-                    Directory.EnumerateDirectories(m_File)
+                    Directory.EnumerateDirectories(m_Pfad)
                     m_Exists = True
                 Catch ex As Exception
                 End Try
@@ -95,7 +95,7 @@ Public Class Tools
         tr = Nothing
         PathExistsTimeOut = m_Exists
     End Function
-    Private Shared m_File As String = ""
+    Private Shared m_Pfad As String = ""
     Private Shared m_Exists As Boolean = False
     Public Shared ProxyUseReady As Boolean = False
     Public Shared ProxyUser As String = ""
