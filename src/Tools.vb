@@ -92,7 +92,6 @@ Public Class Tools
         If tr.Join(5000) = False Then
             tr.Abort()
         End If
-        tr = Nothing
         PathExistsTimeOut = m_Exists
     End Function
     Private Shared m_Pfad As String = ""
